@@ -146,6 +146,22 @@ Public Class Comms
             s_port.Encoding = encoding
             s_port.Open()
 
+            'Mono never raises DataReceived, so there a thread hands waiting bytes to the handler
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                Dim port As SerialPort = s_port
+                Dim poll As New Thread(Sub()
+                                           Try
+                                               While port.IsOpen
+                                                   If port.BytesToRead > 0 Then s_port_DataReceived(port, Nothing) Else Thread.Sleep(10)
+                                               End While
+                                           Catch ex As InvalidOperationException
+                                               'nop: the port was closed
+                                           End Try
+                                       End Sub)
+                poll.IsBackground = True
+                poll.Start()
+            End If
+
             'Did it work? then change connection status
             If s_port.IsOpen = True Then
                 'Update status
@@ -171,6 +187,7 @@ Public Class Comms
         End If
         ' Releases the lock so the next command can be sent after reconnecting.
         commsLocked = False
+        comm_timer.Change(Timeout.Infinite, 0)
         'Update status
         ConnectionStatus = ConnectionStatusCode.Disconnected
     End Sub
@@ -394,6 +411,8 @@ Public Class Comms
         ' Only the 5-byte header is read first. rx_buf(4) is then the command byte and
         ' rx_buf(5) the first payload byte.
         rx_buf.AddRange(ReadBytes(5))
+        'A reply came, so the timeout is off until the next send
+        comm_timer.Change(Timeout.Infinite, 0)
         strBuf = String.Join(" ", rx_buf)
         Debug.WriteLine("Read: " & strBuf.Length & " " & strBuf)
 

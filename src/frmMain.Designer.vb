@@ -493,7 +493,7 @@ Partial Class frmMain
         Me.lblShiftLightRPM.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.lblShiftLightRPM.Location = New System.Drawing.Point(101, 123)
         Me.lblShiftLightRPM.Name = "lblShiftLightRPM"
-        Me.lblShiftLightRPM.Size = New System.Drawing.Size(100, 14)
+        Me.lblShiftLightRPM.Size = New System.Drawing.Size(100, 15)
         Me.lblShiftLightRPM.TabIndex = 6
         Me.lblShiftLightRPM.Text = "###"
         '
@@ -702,7 +702,7 @@ Partial Class frmMain
         Me.lblLoadMAPKPa.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.lblLoadMAPKPa.Location = New System.Drawing.Point(105, 99)
         Me.lblLoadMAPKPa.Name = "lblLoadMAPKPa"
-        Me.lblLoadMAPKPa.Size = New System.Drawing.Size(100, 14)
+        Me.lblLoadMAPKPa.Size = New System.Drawing.Size(100, 15)
         Me.lblLoadMAPKPa.TabIndex = 18
         Me.lblLoadMAPKPa.Text = "###"
         '
@@ -787,7 +787,7 @@ Partial Class frmMain
         Me.lblTPSPercent.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.lblTPSPercent.Location = New System.Drawing.Point(105, 78)
         Me.lblTPSPercent.Name = "lblTPSPercent"
-        Me.lblTPSPercent.Size = New System.Drawing.Size(100, 14)
+        Me.lblTPSPercent.Size = New System.Drawing.Size(100, 15)
         Me.lblTPSPercent.TabIndex = 12
         Me.lblTPSPercent.Text = "###"
         '
@@ -805,7 +805,7 @@ Partial Class frmMain
         Me.lblLoadMode.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.lblLoadMode.Location = New System.Drawing.Point(106, 13)
         Me.lblLoadMode.Name = "lblLoadMode"
-        Me.lblLoadMode.Size = New System.Drawing.Size(100, 14)
+        Me.lblLoadMode.Size = New System.Drawing.Size(100, 15)
         Me.lblLoadMode.TabIndex = 10
         Me.lblLoadMode.Text = "###"
         '
@@ -823,7 +823,7 @@ Partial Class frmMain
         Me.lblLoadVolts.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.lblLoadVolts.Location = New System.Drawing.Point(106, 44)
         Me.lblLoadVolts.Name = "lblLoadVolts"
-        Me.lblLoadVolts.Size = New System.Drawing.Size(100, 14)
+        Me.lblLoadVolts.Size = New System.Drawing.Size(100, 15)
         Me.lblLoadVolts.TabIndex = 8
         Me.lblLoadVolts.Text = "###"
         '

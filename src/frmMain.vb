@@ -380,6 +380,12 @@ Public Class frmMain
         ecuComms.rpmLimits.shiftLight = UInt16.Parse(lblShiftLightRPM.Text)
         lblAuxTriggerPoint.Text = ConvToStr(Buffer.RealTime(43), Buffer.RealTime(44))
         lblAuxHyst.Text = ConvToStr(Buffer.RealTime(45), Buffer.RealTime(46))
+        ' The same refresh for the aux values and the modes, which are also sent whole.
+        ecuComms.auxVals.triggerValue = UInt16.Parse(lblAuxTriggerPoint.Text)
+        ecuComms.auxVals.hyst = UInt16.Parse(lblAuxHyst.Text)
+        ecuComms.auxVals.trigger = Asc(Buffer.RealTime(19))
+        ecuComms.modes.loadMode = RunningLoadMode
+        ecuComms.modes.triggerMode = Asc(Buffer.RealTime(58))
 
         ' Trigger colour change.
         Select Case Asc(Buffer.RealTime(19))
