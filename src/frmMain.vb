@@ -1223,8 +1223,8 @@ Public Class frmMain
         lpKeyName = Key
         lpDefault = sDefault
         ' GetPrivateProfileString copies at most nSize − 1 characters plus a terminating null, so
-        ' a value longer than 255 characters comes back cut. Each MAP key holds 64 values.
-        lpReturnedString = New System.Text.StringBuilder(256)
+        ' the buffer holds a whole line. Each MAP key holds 64 values of up to five characters.
+        lpReturnedString = New System.Text.StringBuilder(1024)
         nSize = lpReturnedString.Capacity
         lpFileName = INIFile
 

@@ -7,6 +7,7 @@ Public Class FormTests
     Private Shared Function ConnectedForm(controller As StandInController) As frmMain
         Dim form As New frmMain
         form.Show()
+        Assert.Contains(controller.Port, form.cmbPort.Items.Cast(Of String)())
         form.cmbPort.SelectedItem = controller.Port
         form.TSConnect.PerformClick()
         Assert.True(StandInController.WaitFor(Function() form.lblConnectionStatus.Text = "Live Mode" AndAlso form.DGVMap.RowCount = 16 AndAlso form.lblHardCut.Text <> "###"))
