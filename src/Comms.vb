@@ -235,29 +235,32 @@ Public Class Comms
         End If
         ' While a command is awaiting its reply, anything except an unforced RT_REQ is copied
         ' and queued, yet PROTO_FAIL is still returned below, so PROTO_FAIL from a locked call
-        ' does not mean the command was lost. An unforced RT_REQ is simply dropped.
-        If commsLocked = True Then
-            'If live mode and not forced then throw away buffers
-            If commandCode <> Proto_Commands.RT_REQ Or forceQ = True Then
-                Debug.WriteLine("Queueing " & commandCode)
-                'If locked queue a buffer
-                Dim taskToQueue As QueuedTask_T
+        ' does not mean the command was lost. An unforced RT_REQ is simply dropped. The UI and
+        ' the serial thread both send, so the check, the queue and the lock are taken together.
+        SyncLock task_Q
+            If commsLocked = True Then
+                'If live mode and not forced then throw away buffers
+                If commandCode <> Proto_Commands.RT_REQ Or forceQ = True Then
+                    Debug.WriteLine("Queueing " & commandCode)
+                    'If locked queue a buffer
+                    Dim taskToQueue As QueuedTask_T
 
-                taskToQueue.command = commandCode
-                ' The clone lets the caller reuse its array before the queued send happens.
-                taskToQueue.data = data.Clone
-                taskToQueue.size = size
-                task_Q.Enqueue(taskToQueue)
+                    taskToQueue.command = commandCode
+                    ' The clone lets the caller reuse its array before the queued send happens.
+                    taskToQueue.data = data.Clone
+                    taskToQueue.size = size
+                    task_Q.Enqueue(taskToQueue)
+                End If
             End If
-        End If
 
-        'If there s a command already running DON T EXECUTE
-        If commsLocked = True Then
-            Debug.WriteLine("Comms locked")
-            Return Proto_Response.PROTO_FAIL
-        Else
-            commsLocked = True
-        End If
+            'If there s a command already running DON T EXECUTE
+            If commsLocked = True Then
+                Debug.WriteLine("Comms locked")
+                Return Proto_Response.PROTO_FAIL
+            Else
+                commsLocked = True
+            End If
+        End SyncLock
         'Activate timer to act on time exceeding
         comm_timer.Change(3000, Timeout.Infinite)
         Debug.WriteLine("Sending command " & commandCode.ToString)
@@ -361,11 +364,11 @@ Public Class Comms
 
         While (idx < count)
             Try
-                ' Loops until exactly count bytes are read. On IOException the port is dropped
-                ' and the unread tail is left zero.
+                ' Loops until exactly count bytes are read. On a closed port or an IOException,
+                ' which also drops the port, the unread tail is left zero.
                 idx += s_port.Read(retArr, idx, count - idx)
             Catch ex As InvalidOperationException
-                'nop
+                Return retArr
             Catch ex As IO.IOException
                 Disconnect()
                 Return retArr
@@ -411,14 +414,18 @@ Public Class Comms
         ' Only the 5-byte header is read first. rx_buf(4) is then the command byte and
         ' rx_buf(5) the first payload byte.
         rx_buf.AddRange(ReadBytes(5))
-        'A reply came, so the timeout is off until the next send
-        comm_timer.Change(Timeout.Infinite, 0)
         strBuf = String.Join(" ", rx_buf)
         Debug.WriteLine("Read: " & strBuf.Length & " " & strBuf)
 
         If ConnectionStatus <> ConnectionStatusCode.LiveMode Then
             dropBytes()
+            ' Bytes dropped before the preamble are made up from the port. With no preamble at
+            ' all, the reply is awaited in the next data.
+            If rx_buf.Count = 0 Then Return
+            rx_buf.AddRange(ReadBytes(5 - rx_buf.Count))
         End If
+        'A reply came, so the timeout is off until the next send
+        comm_timer.Change(Timeout.Infinite, 0)
 
         strBuf = String.Join(" ", rx_buf)
         Debug.WriteLine("After discarding " & preambleOffset & " " & strBuf)
@@ -552,7 +559,10 @@ Public Class Comms
                 Control.CheckForIllegalCrossThreadCalls = False
                 mainClass.tsCommsToGo.Text = " Bytes Left: " & task_Q.Count
 
-                Dim dequedTask As QueuedTask_T = task_Q.Dequeue
+                Dim dequedTask As QueuedTask_T
+                SyncLock task_Q
+                    dequedTask = task_Q.Dequeue
+                End SyncLock
 
 
                 SendCommand(dequedTask.command, dequedTask.data, dequedTask.size, False)

@@ -13,10 +13,7 @@ Public Class Gauge
     Dim line1 As String
     Dim line2 As String
     Dim line3 As String
-    ''' <summary>
-    ''' valueScale is an Integer, so a fractional value given to SetValueScale is rounded.
-    ''' </summary>
-    Dim valueScale As Integer = 1
+    Dim valueScale As Double = 1
     Dim value As Double
 
 
@@ -84,14 +81,14 @@ Public Class Gauge
         ' A span of zero or less draws no red band.
         If redLineSpan > 0 Then
             'Varibles for drawing arc
-            Dim startAngle As Double = startRedLineRange / (endRange - startRange) * 320 + 20
-            Dim endAngle As Double = endRedLineRange / (endRange - startRange) * 320 + 20
+            Dim startAngle As Double = (startRedLineRange - startRange) / (endRange - startRange) * 320 + 20
+            Dim endAngle As Double = (endRedLineRange - startRange) / (endRange - startRange) * 320 + 20
             'Offset end point due to round off error on lines drawn to create arc.
             endAngle = endAngle + 0.4
             Dim range As Integer = endRange - startRange
             ' Example: a red line from 6000 to 8000 on a 0 to 8000 scale gives 36 * 2000 / 8000 =
-            ' 9 segments, so 10 outer and 10 inner points.
-            Dim segmentCount As Integer = 36 * redLineSpan / range
+            ' 9 segments, so 10 outer and 10 inner points. A narrower band still takes one.
+            Dim segmentCount As Integer = Math.Max(1, 36 * redLineSpan / range)
             Dim segmentAngle As Double = (endAngle - startAngle) / segmentCount
 
             'Array to hold points for drawing arc of red line section.
@@ -312,7 +309,7 @@ Public Class Gauge
         ' Angle 0 points straight down because y grows downward, and the scale sweeps 320 degrees
         ' from 20 to 340, leaving a 40-degree gap at the bottom. Example: value 4000, valueScale 1
         ' and range 0 to 8000 give 4000 / 8000 * 320 + 20 = 180, straight up.
-        Dim needleAngle As Double = value / valueScale / (endRange - startRange) * 320 + 20
+        Dim needleAngle As Double = (value / valueScale - startRange) / (endRange - startRange) * 320 + 20
         radius = radius * 0.95
         DrawNeedle(x, y, needleAngle, radius)
         DrawText(x, y, line1, line2, line3, scale)

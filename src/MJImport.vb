@@ -39,33 +39,33 @@ Public Class MJImport
         Dim holderV As String = ""
         Dim arrpositionV As Int64 = 0
 
-        Dim reader As New System.IO.StreamReader(filename)
-        Dim inputline As String = ""
+        Using reader As New System.IO.StreamReader(filename)
+            Dim inputline As String = ""
 
-        While (reader.EndOfStream = False)
-            inputline = reader.ReadLine
-            ' Lines are stored from index 1, and linenumber ends one past the last line. The
-            ' buffer holds at most 50 lines.
-            buffer(linenumber) = inputline
-            linenumber += 1
-        End While
-
-        reader.Close()
+            While (reader.EndOfStream = False)
+                inputline = reader.ReadLine
+                ' Lines are stored from index 1, and linenumber ends one past the last line. The
+                ' buffer grows to hold each line.
+                ReDim Preserve buffer(linenumber)
+                buffer(linenumber) = inputline
+                linenumber += 1
+            End While
+        End Using
 
 
         'LOAD (Y AXIS)------------------------------------
-        For CTR As Int64 = 1 To linenumber
+        For CTR As Int64 = 1 To linenumber - 1
             If Mid(buffer(CTR), 1, 7) = "mapBins" Then
                 arrpositionV = 0
                 ' Parsing starts after the 7-letter key and one separator. The extra pass at Len +
                 ' 1 stores the last number on the line.
                 For CTR2 As Integer = 9 To Len(buffer(CTR)) + 1
                     tempV = Mid(buffer(CTR), CTR2, 1)
-                    ' Each non-digit character closes a value and stores whatever digits were
-                    ' held, so separators must be single characters.
+                    ' Each non-digit character closes a value and stores the digits held, if
+                    ' any, so a separator may be more than one character.
                     If (IsNumeric(tempV) And Not CTR2 = (Len(buffer(CTR)) + 1)) Then
                         holderV &= tempV
-                    Else
+                    ElseIf holderV <> "" Then
                         MJLOADArray(arrpositionV) = Val(holderV)
                         arrpositionV += 1
                         holderV = ""
@@ -77,7 +77,7 @@ Public Class MJImport
         '--------------------------------------------------
 
         'RPM (X AXIS)-------------------------------------
-        For CTR As Int64 = 1 To linenumber
+        For CTR As Int64 = 1 To linenumber - 1
             If Mid(buffer(CTR), 1, 7) = "rpmBins" Then
                 arrpositionV = 0
                 holderV = ""
@@ -85,7 +85,7 @@ Public Class MJImport
                     tempV = Mid(buffer(CTR), CTR2, 1)
                     If (IsNumeric(tempV) And Not CTR2 = (Len(buffer(CTR)) + 1)) Then
                         holderV &= tempV
-                    Else
+                    ElseIf holderV <> "" Then
                         ' The file gives RPM in hundreds, so "12" becomes 1200.
                         MJRPMArray(arrpositionV) = Val(holderV * 100)
                         arrpositionV += 1
@@ -98,7 +98,7 @@ Public Class MJImport
 
         Dim mapnumber = 0
         arrpositionV = 0
-        For CTR As Int64 = 1 To linenumber
+        For CTR As Int64 = 1 To linenumber - 1
             ' Only eight characters are compared, and mapnumber moves on only after a match. Rows
             ' must therefore appear as advance0, advance1 and so on, in order.
             If Mid(buffer(CTR), 1, 8) = "advance" & mapnumber Then
@@ -109,7 +109,7 @@ Public Class MJImport
                     tempV = Mid(buffer(CTR), CTR2, 1)
                     If (IsNumeric(tempV) And Not CTR2 = (Len(buffer(CTR)) + 1)) Then
                         holderV &= tempV
-                    Else
+                    ElseIf holderV <> "" Then
                         ' arrpositionV is not reset between rows, so row r of the grid lands at
                         ' index r * 10 onward.
                         MJMapArray(arrpositionV) = Val(holderV)

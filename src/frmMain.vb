@@ -844,7 +844,10 @@ Public Class frmMain
             Next
         End If
         If e.KeyCode = Keys.Back Then
-            Dim NewVal As Integer = InputBox("Enter New Val:")
+            ' Cancel gives an empty string; that, or any text that is not a number, changes nothing.
+            Dim Entered_Value As String = InputBox("Enter New Val:")
+            If Not IsNumeric(Entered_Value) Then Exit Sub
+            Dim NewVal As Integer = Entered_Value
             For Load_Byte = 0 To DGVMap.SelectedCells.Count - 1
                 DGVMap.SelectedCells(Load_Byte).Value = NewVal
                 If DGVMap.SelectedCells(Load_Byte).Value >= 56 Then DGVMap.SelectedCells(Load_Byte).Value = 55
@@ -1455,6 +1458,8 @@ Public Class frmMain
         If Not String.IsNullOrEmpty(OpenString) Then
             Dim MJ As New MJImport
             MJ.StartImport(OpenString, Temp_Map)
+        Else
+            Exit Sub
         End If
 
         Visualise_Map(Temp_Map)

@@ -206,6 +206,7 @@ Public Class graph3D
                 g.DrawEllipse(p, px, py, 1, 0)
 
             End If
+            p.Dispose()
         End Sub
 
         Public Sub DrawLine(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal z2 As Integer, ByRef front As Integer)
@@ -220,6 +221,7 @@ Public Class graph3D
 
             ' draw a line to those points.
             g.DrawLine(p, px, py, px2, py2)
+            p.Dispose()
         End Sub
 
         Public Sub DrawGradientFillTriangle(ByVal pt1 As PointClass, ByVal pt2 As PointClass, ByVal pt3 As PointClass, ByVal color1 As Color, ByVal color2 As Color, ByVal color3 As Color)
@@ -311,10 +313,9 @@ Public Class graph3D
     End Class
 
     Public Sub IncZ(ByVal x As Double, ByVal y As Double, ByVal inc As Double)
-        ' The index y * 16 + x matches the row layout built in Set_viewport_angle only when
-        ' X_Array holds 16 values. The Double index is rounded to an Integer before the array is
-        ' read.
-        Dim pt As PointClass = points(y * 16 + x)
+        ' Rows hold X_Array.Length values, as Set_viewport_angle builds them. The Double index is
+        ' rounded to an Integer before the array is read.
+        Dim pt As PointClass = points(y * X_Array.Length + x)
         ' Moves the displayed point along yVec, which has had the same scaling and rotation as the
         ' surface. The step therefore shows without a rebuild. Translate rounds each component, so
         ' a small scaled step can round to zero until the next rebuild.
@@ -322,7 +323,7 @@ Public Class graph3D
         ' originalZ holds the map value. Updating it keeps the edit through Reset, which the next
         ' Set_viewport_angle call performs.
         pt.originalZ = (pt.originalZ + inc)
-        points(y * 16 + x) = pt
+        points(y * X_Array.Length + x) = pt
         ' The colour scale is recomputed over all edited values. Lifting the highest cell can
         ' therefore shift the colours of every other cell.
         extentValues = GetOriginalExtents()
@@ -332,8 +333,7 @@ Public Class graph3D
             If Not (points(i) Is Nothing) Then
                 ' Maps a map value onto the colour table. With minZ 20, height 100 and colorCount
                 ' 16, a value of 70 gives 8, which is pure green. The result is clamped to 15 and
-                ' rounded to the nearest index. If every cell holds the same value, height is 0
-                ' and this division gives no usable index.
+                ' rounded to the nearest index.
                 Dim index = (points(i).originalZ - extentValues.minZ) / extentValues.height * colorCount
                 If index > colorCount - 1 Then
                     index = colorCount - 1
@@ -356,7 +356,7 @@ Public Class graph3D
     ''' </summary>
     Private Function [GetPoint](ByVal x As Double, ByVal y As Double)
         Try
-            Return points(y * 16 + x)
+            Return points(y * X_Array.Length + x)
         Catch ex As Exception
             Return 0
         End Try
@@ -408,6 +408,8 @@ Public Class graph3D
         extentValues.width = extentValues.maxX - extentValues.minX
         extentValues.breadth = extentValues.maxY - extentValues.minY
         extentValues.height = extentValues.maxZ - extentValues.minZ
+        ' A flat map has no height; one unit keeps its scale and colours finite.
+        If extentValues.height = 0 Then extentValues.height = 1
 
         Return extentValues
     End Function
@@ -458,6 +460,8 @@ Public Class graph3D
         extentValues.width = extentValues.maxX - extentValues.minX
         extentValues.breadth = extentValues.maxY - extentValues.minY
         extentValues.height = extentValues.maxZ - extentValues.minZ
+        ' A flat map has no height; one unit keeps its scale and colours finite.
+        If extentValues.height = 0 Then extentValues.height = 1
 
         Return extentValues
     End Function
@@ -769,7 +773,7 @@ Public Class graph3D
 
             ' draw the small axis lines.
             For i = 8 To axisPoints.Length - 1 Step 2
-                viewport.DrawLine(axisPoints(i).x, axisPoints(i).y, axisPoints(i).z, axisPoints(i + 1).x, axisPoints(i + 1).y, axisPoints(i + 1).z, front)
+                If Not (axisPoints(i) Is Nothing) Then viewport.DrawLine(axisPoints(i).x, axisPoints(i).y, axisPoints(i).z, axisPoints(i + 1).x, axisPoints(i + 1).y, axisPoints(i + 1).z, front)
             Next
 
             ' draw the axis labels.
@@ -813,12 +817,10 @@ Public Class graph3D
                 For x = 0 To X_Array.Length - 2
                     If Not (points(x) Is Nothing) Then
                         ' Each grid cell is split into two triangles: (x, y), (x, y+1), (x+1, y+1)
-                        ' and (x+1, y+1), (x+1, y), (x, y). Rows are addressed here with a stride
-                        ' of Y_Array.Length. Set_viewport_angle stores X_Array.Length values per
-                        ' row, so the two layouts agree only when both arrays have the same
-                        ' length.
-                        viewport.DrawGradientFillTriangle(points(y * Y_Array.Length + x), points((y + 1) * Y_Array.Length + x), points((y + 1) * Y_Array.Length + x + 1), points(y * Y_Array.Length + x).pointColor, points((y + 1) * Y_Array.Length + x).pointColor, points((y + 1) * Y_Array.Length + x + 1).pointColor)
-                        viewport.DrawGradientFillTriangle(points((y + 1) * Y_Array.Length + x + 1), points(y * Y_Array.Length + x + 1), points(y * Y_Array.Length + x), points((y + 1) * Y_Array.Length + x + 1).pointColor, points(y * Y_Array.Length + x + 1).pointColor, points(y * Y_Array.Length + x).pointColor)
+                        ' and (x+1, y+1), (x+1, y), (x, y). Rows hold X_Array.Length values, as
+                        ' Set_viewport_angle stores them.
+                        viewport.DrawGradientFillTriangle(points(y * X_Array.Length + x), points((y + 1) * X_Array.Length + x), points((y + 1) * X_Array.Length + x + 1), points(y * X_Array.Length + x).pointColor, points((y + 1) * X_Array.Length + x).pointColor, points((y + 1) * X_Array.Length + x + 1).pointColor)
+                        viewport.DrawGradientFillTriangle(points((y + 1) * X_Array.Length + x + 1), points(y * X_Array.Length + x + 1), points(y * X_Array.Length + x), points((y + 1) * X_Array.Length + x + 1).pointColor, points(y * X_Array.Length + x + 1).pointColor, points(y * X_Array.Length + x).pointColor)
                     End If
                 Next
             Next
@@ -831,8 +833,8 @@ Public Class graph3D
             For x = 0 To X_Array.Length - 2
                 If (points(x) Is Nothing) Then
                 Else
-                    viewport.DrawLine(points(y * Y_Array.Length + x).x, points(y * Y_Array.Length + x).y, points(y * Y_Array.Length + x).z, points(y * Y_Array.Length + x + 1).x, points(y * Y_Array.Length + x + 1).y, points(y * Y_Array.Length + x + 1).z, 0)
-                    viewport.DrawLine(points(y * Y_Array.Length + x).x, points(y * Y_Array.Length + x).y, points(y * Y_Array.Length + x).z, points((y + 1) * Y_Array.Length + x).x, points((y + 1) * Y_Array.Length + x).y, points((y + 1) * Y_Array.Length + x).z, 0)
+                    viewport.DrawLine(points(y * X_Array.Length + x).x, points(y * X_Array.Length + x).y, points(y * X_Array.Length + x).z, points(y * X_Array.Length + x + 1).x, points(y * X_Array.Length + x + 1).y, points(y * X_Array.Length + x + 1).z, 0)
+                    viewport.DrawLine(points(y * X_Array.Length + x).x, points(y * X_Array.Length + x).y, points(y * X_Array.Length + x).z, points((y + 1) * X_Array.Length + x).x, points((y + 1) * X_Array.Length + x).y, points((y + 1) * X_Array.Length + x).z, 0)
                 End If
             Next
         Next
@@ -840,14 +842,14 @@ Public Class graph3D
         ' Closes the last row, which the cell loop above does not reach.
         For x = 0 To X_Array.Length - 2
             If Not (points(x) Is Nothing) Then
-                viewport.DrawLine(points((Y_Array.Length - 1) * Y_Array.Length + x).x, points((Y_Array.Length - 1) * Y_Array.Length + x).y, points((Y_Array.Length - 1) * Y_Array.Length + x).z, points((Y_Array.Length - 1) * Y_Array.Length + x + 1).x, points((Y_Array.Length - 1) * Y_Array.Length + x + 1).y, points((Y_Array.Length - 1) * Y_Array.Length + x + 1).z, 0)
+                viewport.DrawLine(points((Y_Array.Length - 1) * X_Array.Length + x).x, points((Y_Array.Length - 1) * X_Array.Length + x).y, points((Y_Array.Length - 1) * X_Array.Length + x).z, points((Y_Array.Length - 1) * X_Array.Length + x + 1).x, points((Y_Array.Length - 1) * X_Array.Length + x + 1).y, points((Y_Array.Length - 1) * X_Array.Length + x + 1).z, 0)
             End If
         Next
 
         ' Closes the last column.
         For y = 0 To Y_Array.Length - 2
             If Not (points(X_Array.Length - 1) Is Nothing) Then
-                viewport.DrawLine(points(y * Y_Array.Length + X_Array.Length - 1).x, points(y * Y_Array.Length + X_Array.Length - 1).y, points(y * Y_Array.Length + X_Array.Length - 1).z, points((y + 1) * Y_Array.Length + X_Array.Length - 1).x, points((y + 1) * Y_Array.Length + X_Array.Length - 1).y, points((y + 1) * Y_Array.Length + X_Array.Length - 1).z, 0)
+                viewport.DrawLine(points(y * X_Array.Length + X_Array.Length - 1).x, points(y * X_Array.Length + X_Array.Length - 1).y, points(y * X_Array.Length + X_Array.Length - 1).z, points((y + 1) * X_Array.Length + X_Array.Length - 1).x, points((y + 1) * X_Array.Length + X_Array.Length - 1).y, points((y + 1) * X_Array.Length + X_Array.Length - 1).z, 0)
             End If
         Next
 

@@ -35,6 +35,11 @@ Public Class CommsTests
             Assert.Equal(8000, comms.ControllersMap.SpeedArray(15))
             Assert.Equal(13, comms.ControllersMap.AdvArray(17))
             Assert.Equal(&H3F, Asc(Buffer.RealTime(47)))
+
+            ' Three seconds and more with nothing to send is no time-out.
+            Dim quietUntil = DateTime.Now.AddSeconds(3.5)
+            Assert.Empty(Dialogs.Closed(Sub() StandInController.WaitFor(Function() DateTime.Now > quietUntil)))
+            Assert.Equal(Comms.ConnectionStatusCode.LiveMode, comms.ConnectionStatus)
             comms.Disconnect()
         End Using
     End Sub
@@ -47,6 +52,19 @@ Public Class CommsTests
             Assert.True(StandInController.WaitFor(Function() failures = 1))
             Assert.Equal(Comms.ConnectionStatusCode.Disconnected, comms.ConnectionStatus)
             Assert.False(comms.IsConnected)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NoiseBeforeAReplyIsPassedOver()
+        Using port As New StandInController("/dev/ttyS93", peer:="STDIO")
+            Assert.True(comms.Connect(form, port.Port, Text.Encoding.GetEncoding(1252)))
+
+            ' Five bytes with no preamble, then one stray byte before the product check's reply.
+            port.Send(1, 2, 3, 4, 5, 0, &H4D, &H45, 1, 0, &HF, 0)
+
+            Assert.True(StandInController.WaitFor(Function() statuses.Contains(Comms.ConnectionStatusCode.Connected)))
+            comms.Disconnect()
         End Using
     End Sub
 

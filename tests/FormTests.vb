@@ -39,6 +39,8 @@ Public Class FormTests
             form.DGVMap.CurrentCell = form.DGVMap(2, 1)
             Dim keyUp = GetType(frmMain).GetMethod("DGVMap_KeyUp", BindingFlags.NonPublic Or BindingFlags.Instance)
 
+            ' Backspace asks for the value; cancelling it changes nothing.
+            Assert.Single(Dialogs.Closed(Sub() keyUp.Invoke(form, New Object() {form.DGVMap, New KeyEventArgs(Keys.Back)})))
             keyUp.Invoke(form, New Object() {form.DGVMap, New KeyEventArgs(Keys.W)})
             form.btnBurnMap.PerformClick()
             Assert.True(StandInController.WaitFor(Function() controller.Log.Contains("request 0A")))

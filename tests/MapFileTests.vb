@@ -60,9 +60,16 @@ Public Class MapFileTests
         Assert.Equal(1200, map.SpeedArray(0))
     End Sub
 
-    <Fact>
-    Public Sub MegajoltMapWidensToSixteenBySixteen()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub MegajoltMapWidensToSixteenBySixteen(padded As Boolean)
         Dim sample = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "megajolt-map.txt")
+        If padded Then
+            ' Two-character separators, one more ending each line, and over fifty lines.
+            IO.File.WriteAllLines(file, IO.File.ReadAllLines(sample).Select(Function(line) line.Replace(",", ", ") & ",").Concat(Enumerable.Repeat("", 50)))
+            sample = file
+        End If
         Dim map As New Map
         Dim sourceLoads = {10, 20, 30, 40, 50, 60, 70, 80, 90, 100}
         Dim sourceSpeeds = {500, 1000, 1500, 2000, 2500, 3000, 3500, 4000, 5000, 6000}
@@ -90,6 +97,13 @@ Public Class MapFileTests
                 End If
             Next
         Next
+    End Sub
+
+    <Fact>
+    Public Sub CancelledConvertShowsAndOffersNothing()
+        form.Show()
+
+        Assert.Single(Dialogs.Closed(Sub() form.TSNODIZImport.PerformClick()))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

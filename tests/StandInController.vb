@@ -4,7 +4,8 @@ Imports System.Threading
 
 ''' <summary>
 ''' Starts the stand-in controller behind a pseudo-terminal named port, as the README's start
-''' command does, and keeps what it logs of each request.
+''' command does, and keeps what it logs of each request. With peer "STDIO", the test itself
+''' answers on the port through Send.
 ''' </summary>
 Public NotInheritable Class StandInController
     Implements IDisposable
@@ -13,14 +14,16 @@ Public NotInheritable Class StandInController
     Private ReadOnly socat As Process
     Private ReadOnly lines As New Text.StringBuilder
 
-    Public Sub New(port As String, Optional args As String = "")
+    Public Sub New(port As String, Optional args As String = "", Optional peer As String = Nothing)
         Me.Port = port
         Dim testDir = AppDomain.CurrentDomain.BaseDirectory
         Dim config = New DirectoryInfo(testDir).Parent.Name
         Dim root = Path.GetFullPath(Path.Combine(testDir, "..", "..", "..", ".."))
         Dim controller = Path.Combine(root, "stubs", "Controller", "bin", config, "net10.0", "Controller.dll")
-        Dim info As New ProcessStartInfo("socat", $"pty,raw,echo=0,link={port} ""EXEC:dotnet {controller} {args}""")
+        Dim info As New ProcessStartInfo("socat", $"pty,raw,echo=0,link={port} ""{If(peer, $"EXEC:dotnet {controller} {args}")}""")
         info.UseShellExecute = False
+        info.RedirectStandardInput = True
+        info.RedirectStandardOutput = True
         info.RedirectStandardError = True
         info.EnvironmentVariables.Remove("LD_PRELOAD")
         socat = Process.Start(info)
@@ -31,6 +34,11 @@ Public NotInheritable Class StandInController
                                             End Sub
         socat.BeginErrorReadLine()
         Assert.True(WaitFor(Function() File.Exists(port)), "no pseudo-terminal at " & port)
+    End Sub
+
+    Public Sub Send(ParamArray bytes As Byte())
+        socat.StandardInput.BaseStream.Write(bytes, 0, bytes.Length)
+        socat.StandardInput.BaseStream.Flush()
     End Sub
 
     Public ReadOnly Property Log As String
