@@ -185,8 +185,12 @@ Public Class Comms
             s_port.DiscardOutBuffer()
             s_port.Close()
         End If
-        ' Releases the lock so the next command can be sent after reconnecting.
+        ' Releases the lock so the next command can be sent after reconnecting, and drops the
+        ' commands still queued for this link.
         commsLocked = False
+        SyncLock task_Q
+            task_Q.Clear()
+        End SyncLock
         comm_timer.Change(Timeout.Infinite, 0)
         'Update status
         ConnectionStatus = ConnectionStatusCode.Disconnected
