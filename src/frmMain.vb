@@ -44,7 +44,7 @@ Public Class frmMain
     '#
     '#********************************************************************************************
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         ' Configure drop down lists.
         cmbPort.Items.AddRange(System.IO.Ports.SerialPort.GetPortNames())
@@ -186,7 +186,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub tmrTimeout_Tick(sender As System.Object, e As System.EventArgs) Handles tmrRT.Tick
+    Private Sub tmrRT_Tick(sender As System.Object, e As System.EventArgs) Handles tmrRT.Tick
 
         ' Requests one live frame per timer tick. LiveModeDataReceived then redraws the dash.
         ecuComms.getRTFrame(False)
@@ -268,7 +268,7 @@ Public Class frmMain
         lblLoadVolts.Text = Temp_Load_Volts
 
         ' The ×100 lets 0–5 V fill the bar's 0–500 range, so 2.5 V sets 250.
-        pbLoadVolts.Value = Temp_Load_Volts * Timeout_Time
+        pbLoadVolts.Value = Temp_Load_Volts * 100
 
         ' Update the load mode stuff.
         RunningLoadMode = Asc(Buffer.RealTime(28))
@@ -455,7 +455,7 @@ Public Class frmMain
         'create the RPM gauge
 
         RPMGauge = New Gauge(100, 0, 8, 1, 5, 8, Color.White, "Engine Speed", "RPM", "x1000", g)
-        LoadGauge = New Gauge(100, 0, 300, 20, 90, Timeout_Time, Color.White, "Load", "Load", "-", g)
+        LoadGauge = New Gauge(100, 0, 300, 20, 90, 100, Color.White, "Load", "Load", "-", g)
         AdvanceGauge = New Gauge(55, 0, 50, 10, 40, 50, Color.White, "Advance", "Degrees", "", g)
         'create a load gauge
         'create ignition advance gauge
@@ -553,7 +553,7 @@ Public Class frmMain
         Return Int(Num / 256)
     End Function
     Private Function CheckSum(TestMap As Map)
-        If (TestMap.AdvArray(0) + TestMap.AdvArray(10) + TestMap.AdvArray(Timeout_Time)) = TestMap.CheckSum Then
+        If (TestMap.AdvArray(0) + TestMap.AdvArray(10) + TestMap.AdvArray(100)) = TestMap.CheckSum Then
             MsgBox(Str(TestMap.CheckSum))
             Return (1)
         Else
@@ -778,7 +778,7 @@ Public Class frmMain
                                         12, 16, 21, 22, 25, 28, 30, 33, 35, 35, 36, 37, 38, 39, 40, 10, 12, 16, 21, 22, 25, 28, 30, 33, 35, 35, 36, 37, 38, 39, 40, 10, 12, 16, 21, 22, 25, 28, 30, 33, 35, 35, 36, 37, 38, 39, 40, 10, 12, 16, 21, 22, 25, 28, 30, 33, 35, 35, 36, 37, 38, 39, 40, 10, _
                                         12, 16, 21, 22, 25, 28, 30, 33, 35, 35, 36, 37, 38, 39, 40}
         TargetMap.SpeedArray = New Integer() {800, 1000, 1300, 1700, 2000, 2500, 3000, 3500, 4000, 4500, 5000, 5500, 6000, 6500, 7000, 7500}
-        TargetMap.LoadArray = New Integer() {0, 5, 10, 15, 20, 25, 30, 35, 45, 50, 55, 60, 70, 80, 90, Timeout_Time}
+        TargetMap.LoadArray = New Integer() {0, 5, 10, 15, 20, 25, 30, 35, 45, 50, 55, 60, 70, 80, 90, 100}
     End Sub
     Private Sub DGVMap_CellDoubleClick(ByVal sender As System.Object, _
     ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) _
@@ -807,7 +807,7 @@ Public Class frmMain
     End Sub
     Private Sub DGVMap_KeyUp(ByVal sender As System.Object, _
        ByVal e As System.Windows.Forms.KeyEventArgs) Handles DGVMap.KeyUp
-        Dim Load_Byte As Integer
+        Dim Cell_Index As Integer
         Dim ArrayPos As Integer
 
         ' Editing depends on this exact status text, which ConnectionStatusChangedDelegate sets
@@ -822,24 +822,24 @@ Public Class frmMain
 
 
         If e.KeyCode = Keys.Q Then '  Advance down
-            For Load_Byte = 0 To DGVMap.SelectedCells.Count - 1
-                DGVMap.SelectedCells(Load_Byte).Value = DGVMap.SelectedCells(Load_Byte).Value - 1
-                If DGVMap.SelectedCells(Load_Byte).Value = -1 Then DGVMap.SelectedCells(Load_Byte).Value = 0
+            For Cell_Index = 0 To DGVMap.SelectedCells.Count - 1
+                DGVMap.SelectedCells(Cell_Index).Value = DGVMap.SelectedCells(Cell_Index).Value - 1
+                If DGVMap.SelectedCells(Cell_Index).Value = -1 Then DGVMap.SelectedCells(Cell_Index).Value = 0
                 ' Column 0 holds the load labels, so grid column c, row r maps to AdvArray(c + 16r
                 ' − 1). Column 1, row 0 is index 0, and column 16, row 15 is index 255.
-                ArrayPos = DGVMap.SelectedCells(Load_Byte).ColumnIndex + (16 * DGVMap.SelectedCells(Load_Byte).RowIndex) - 1
-                ecuComms.ControllersMap.AdvArray(ArrayPos) = Integer.Parse(DGVMap.SelectedCells(Load_Byte).Value)
+                ArrayPos = DGVMap.SelectedCells(Cell_Index).ColumnIndex + (16 * DGVMap.SelectedCells(Cell_Index).RowIndex) - 1
+                ecuComms.ControllersMap.AdvArray(ArrayPos) = Integer.Parse(DGVMap.SelectedCells(Cell_Index).Value)
 
             Next
 
         End If
         If e.KeyCode = Keys.W Then 'Advance increment
-            For Load_Byte = 0 To DGVMap.SelectedCells.Count - 1
-                DGVMap.SelectedCells(Load_Byte).Value = DGVMap.SelectedCells(Load_Byte).Value + 1
+            For Cell_Index = 0 To DGVMap.SelectedCells.Count - 1
+                DGVMap.SelectedCells(Cell_Index).Value = DGVMap.SelectedCells(Cell_Index).Value + 1
                 ' These edits keep advance within 0–55.
-                If DGVMap.SelectedCells(Load_Byte).Value = 56 Then DGVMap.SelectedCells(Load_Byte).Value = 55
-                ArrayPos = DGVMap.SelectedCells(Load_Byte).ColumnIndex + (16 * DGVMap.SelectedCells(Load_Byte).RowIndex) - 1
-                ecuComms.ControllersMap.AdvArray(ArrayPos) = Integer.Parse(DGVMap.SelectedCells(Load_Byte).Value)
+                If DGVMap.SelectedCells(Cell_Index).Value = 56 Then DGVMap.SelectedCells(Cell_Index).Value = 55
+                ArrayPos = DGVMap.SelectedCells(Cell_Index).ColumnIndex + (16 * DGVMap.SelectedCells(Cell_Index).RowIndex) - 1
+                ecuComms.ControllersMap.AdvArray(ArrayPos) = Integer.Parse(DGVMap.SelectedCells(Cell_Index).Value)
 
             Next
         End If
@@ -848,11 +848,11 @@ Public Class frmMain
             Dim Entered_Value As String = InputBox("Enter New Val:")
             If Not IsNumeric(Entered_Value) Then Exit Sub
             Dim NewVal As Integer = Entered_Value
-            For Load_Byte = 0 To DGVMap.SelectedCells.Count - 1
-                DGVMap.SelectedCells(Load_Byte).Value = NewVal
-                If DGVMap.SelectedCells(Load_Byte).Value >= 56 Then DGVMap.SelectedCells(Load_Byte).Value = 55
-                ArrayPos = DGVMap.SelectedCells(Load_Byte).ColumnIndex + (16 * DGVMap.SelectedCells(Load_Byte).RowIndex) - 1
-                ecuComms.ControllersMap.AdvArray(ArrayPos) = Integer.Parse(DGVMap.SelectedCells(Load_Byte).Value)
+            For Cell_Index = 0 To DGVMap.SelectedCells.Count - 1
+                DGVMap.SelectedCells(Cell_Index).Value = NewVal
+                If DGVMap.SelectedCells(Cell_Index).Value >= 56 Then DGVMap.SelectedCells(Cell_Index).Value = 55
+                ArrayPos = DGVMap.SelectedCells(Cell_Index).ColumnIndex + (16 * DGVMap.SelectedCells(Cell_Index).RowIndex) - 1
+                ecuComms.ControllersMap.AdvArray(ArrayPos) = Integer.Parse(DGVMap.SelectedCells(Cell_Index).Value)
 
             Next
         End If
@@ -873,9 +873,9 @@ Public Class frmMain
 
         Else
 
-            For Load_Byte = 0 To DGVMap.SelectedCells.Count - 1
-                ArrayPos = DGVMap.SelectedCells(Load_Byte).ColumnIndex + (16 * DGVMap.SelectedCells(Load_Byte).RowIndex) - 1
-                ecuComms.writeMapCell(ArrayPos, DGVMap.SelectedCells(Load_Byte).Value)
+            For Cell_Index = 0 To DGVMap.SelectedCells.Count - 1
+                ArrayPos = DGVMap.SelectedCells(Cell_Index).ColumnIndex + (16 * DGVMap.SelectedCells(Cell_Index).RowIndex) - 1
+                ecuComms.writeMapCell(ArrayPos, DGVMap.SelectedCells(Cell_Index).Value)
             Next
         End If
 
@@ -1100,8 +1100,7 @@ Public Class frmMain
             Import_Map(OpenString, SystemsMap)
             Visualise_Map(SystemsMap)
             Answer = MsgBox("Would you like to also send this map the OBVERIA Pro?", MsgBoxStyle.YesNo, "Map Opening")
-            ' 6 is MsgBoxResult.Yes.
-            If Answer = 6 Then
+            If Answer = MsgBoxResult.Yes Then
                 Write_Map_To_Controller(SystemsMap)
             Else : MsgBox("Map View Mode: MAP SHOWN IS NOT LOADED INTO CONTROLLER." & vbCrLf & "Press 'Read Map' to reload controllers map.", MsgBoxStyle.Information)
             End If
@@ -1417,7 +1416,7 @@ Public Class frmMain
         ecuComms.setAndBurnAuxVals()
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles btn6026.Click
+    Private Sub btn6026_Click(sender As System.Object, e As System.EventArgs) Handles btn6026.Click
         ecuComms.modes.triggerMode = 2
         ecuComms.setAndBurnModes()
     End Sub
@@ -1445,15 +1444,15 @@ Public Class frmMain
     End Sub
 
     Private Sub TSNODIZImport_Click(sender As System.Object, e As System.EventArgs) Handles TSNODIZImport.Click
-        Dim helloWorld As New OpenFileDialog()
+        Dim MJFileDialog As New OpenFileDialog()
         Dim Answer As Integer
         Dim OpenString As String = String.Empty
         Dim Temp_Map As New Map
 
         ' Show the OpenFileDialog by calling ShowDialog method.
         ' The user interaction in the dialog result is stored in the DialogResult enumeration.
-        If helloWorld.ShowDialog(Me) = DialogResult.OK Then
-            OpenString = helloWorld.FileName
+        If MJFileDialog.ShowDialog(Me) = DialogResult.OK Then
+            OpenString = MJFileDialog.FileName
         End If
         If Not String.IsNullOrEmpty(OpenString) Then
             Dim MJ As New MJImport
@@ -1464,13 +1463,13 @@ Public Class frmMain
 
         Visualise_Map(Temp_Map)
         Answer = MsgBox("Would you like to also send this map the OBVERIA Pro?", MsgBoxStyle.YesNo, "Map Opening")
-        If Answer = 6 Then
+        If Answer = MsgBoxResult.Yes Then
             Write_Map_To_Controller(Temp_Map)
         Else
             MsgBox("Map View Mode: MAP SHOWN IS NOT LOADED INTO CONTROLLER." & vbCrLf & "Press 'Read Map' to reload controllers map.", MsgBoxStyle.Information)
             Answer = MsgBox("Would you like to Save this converted map to a OBVERIA type map file? Note limiters will be set to DEFAULT!", MsgBoxStyle.YesNo, "Map Saving")
 
-            If Answer = 6 Then
+            If Answer = MsgBoxResult.Yes Then
                 Save_Map_To_File(Temp_Map)
             Else
                 MsgBox("Map View Mode: MAP SHOWN IS NOT LOADED INTO CONTROLLER NOR IS IT SAVED." & vbCrLf & "Press 'Read Map' to reload controllers map.", MsgBoxStyle.Information)
