@@ -111,7 +111,7 @@ Public Class Comms
         Get
             ' Depends on enum order: Connected, ConfigMode and LiveMode must stay the values
             ' at or above Connected.
-            Return (CInt(connCode) >= CInt(ConnectionStatusCode.Connected))
+            Return (connCode >= ConnectionStatusCode.Connected)
         End Get
     End Property
 
@@ -206,7 +206,7 @@ Public Class Comms
             ' Two running sums mod 255, with the low sum sent first. Example: bytes 02 05 give
             ' low 2 then 7 and high 2 then 9, so 0x0907. Both sums stay below 255, so the
             ' shift never overflows 16 bits.
-            crc_low = (CInt(data(idx)) + crc_low) Mod 255
+            crc_low = (data(idx) + crc_low) Mod 255
             crc_hi = (crc_hi + crc_low) Mod 255
         Next
 
@@ -230,7 +230,6 @@ Public Class Comms
     End Sub
 
     Public Function SendCommand(ByVal commandCode As Proto_Commands, ByRef data() As Byte, ByVal size As Integer, ByVal forceQ As Boolean) As Proto_Response
-        Dim stx As Byte
         Dim crc As UInt16
         Dim tx_buf(1024) As Byte
         Dim strbuf As String
@@ -348,7 +347,7 @@ Public Class Comms
         Dim idx As Integer = rx_buf.IndexOf(CByte(&H4D))
 
         If idx <> -1 Then
-            Dim idx2 As Integer = CInt(rx_buf.IndexOf(CByte(&H45), idx))
+            Dim idx2 As Integer = rx_buf.IndexOf(CByte(&H45), idx)
             'Preamble found
             If idx2 <> -1 Then
                 rx_buf.RemoveRange(0, idx)
@@ -382,17 +381,11 @@ Public Class Comms
     End Function
 
     Sub s_port_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles s_port.DataReceived
-        Dim cmd As ConnectionStatusCode
         Dim preambleOffset As Integer = 0
-        Dim Proto_Command As Byte = &H0
         Dim cmd_size As UInt16 = 0
-        Dim bytesToRead As Integer = 0
         Dim ready As Boolean = False
         Dim size As UInt16
-        Dim idx As Integer
         Dim strBuf As String
-        Dim commandCode As Proto_Commands
-        Dim crc As UInt16
 
         ' DataReceived runs on a worker thread, and this pause gives the rest of the frame
         ' time to arrive before BytesToRead is sampled.
@@ -443,7 +436,7 @@ Public Class Comms
         ' with byte 47 only for a single-byte encoding.
         If ConnectionStatus = ConnectionStatusCode.LiveMode Then
             ready = True
-            cmd_size = &H41
+            cmd_size = Command_Size.RSP_RT_SIZE
             rx_buf.AddRange(ReadBytes(cmd_size - 5))
             Buffer.RealTime = s_port.Encoding.GetString(rx_buf.ToArray)
 
@@ -459,8 +452,8 @@ Public Class Comms
             'Buffer is composed of frames of data, max 256 bytes per frame
             'initial preamble lock is established; I think a new frame starts somewhere here; hence "ready" is declared now true (?)
             Select Case rx_buf(4)
-                Case &HF
-                    cmd_size = &H1
+                Case Proto_Commands.CHECK_PRODUCT_RSP
+                    cmd_size = Command_Size.RSP_CHECK_PRODUCT_SIZE
                     'New sequence for the packets with crc without renumeration
                     rx_buf.AddRange(ReadBytes(cmd_size))
                     ready = True
@@ -480,17 +473,17 @@ Public Class Comms
                         s_port.Close()
                         OnDeviceConnectionFailed()
                     End If
-                Case CByte(Proto_Commands.GET_FULL_MAP_RSP)
+                Case Proto_Commands.GET_FULL_MAP_RSP
                     'calc command size
-                    cmd_size = 321
+                    cmd_size = Command_Size.RSP_GET_FULL_MAP_SIZE
                     ' 5 header bytes plus 321 give 326. Skipping the status byte at index 5
                     ' leaves 320 map bytes, from index 6 to 325.
                     rx_buf.AddRange(ReadBytes(cmd_size))
                     'new sequence for the frames without ORed address
                     ready = True
                     mapReceived(rx_buf.GetRange(6, cmd_size - 1).ToArray, cmd_size - 1)
-                Case CByte(Proto_Commands.SET_MAP_PART_DATA_RSP)
-                    cmd_size = 1
+                Case Proto_Commands.SET_MAP_PART_DATA_RSP
+                    cmd_size = Command_Size.RSP_SET_MAP_PART_DATA_SIZE
                     'New sequence for the frames without ORed address
                     ready = True
                     rx_buf.AddRange(ReadBytes(cmd_size))
@@ -498,32 +491,32 @@ Public Class Comms
                     If rx_buf(5) Then
                         MsgBox("Could not perform operation. Try again please", MsgBoxStyle.Information)
                     End If
-                Case CByte(Proto_Commands.SET_MAP_FULL_DATA_RSP)
-                    cmd_size = 1
+                Case Proto_Commands.SET_MAP_FULL_DATA_RSP
+                    cmd_size = Command_Size.RSP_SET_MAP_FULL_DATA_SIZE
                     'New sequence for the frames without ORed address
                     ready = True
                     rx_buf.AddRange(ReadBytes(cmd_size))
                     If rx_buf(5) Then
                         MsgBox("Could not perform operation. Try again please", MsgBoxStyle.Information)
                     End If
-                Case CByte(Proto_Commands.SET_BURN_LOAD_DATA_RSP)
-                    cmd_size = 1
+                Case Proto_Commands.SET_BURN_LOAD_DATA_RSP
+                    cmd_size = Command_Size.RSP_SET_BURN_LOAD_DATA_SIZE
                     'New sequence for the frames without ORed address
                     ready = True
                     rx_buf.AddRange(ReadBytes(cmd_size))
                     If rx_buf(5) Then
                         MsgBox("Could not perform operation. Try again please", MsgBoxStyle.Information)
                     End If
-                Case CByte(Proto_Commands.SET_BURN_RPM_DATA_RSP)
-                    cmd_size = 1
+                Case Proto_Commands.SET_BURN_RPM_DATA_RSP
+                    cmd_size = Command_Size.RSP_SET_BURN_RPM_DATA_SIZE
                     'New sequence for the frames without ORed address
                     ready = True
                     rx_buf.AddRange(ReadBytes(cmd_size))
                     If rx_buf(5) Then
                         MsgBox("Could not perform operation. Try again please", MsgBoxStyle.Information)
                     End If
-                Case CByte(Proto_Commands.STORE_MAP_RSP)
-                    cmd_size = 1
+                Case Proto_Commands.STORE_MAP_RSP
+                    cmd_size = Command_Size.RSP_STORE_MAP_RSP
                     'New sequence for the frames without ORed address
                     ready = True
                     rx_buf.AddRange(ReadBytes(cmd_size))
