@@ -159,7 +159,6 @@ Public Class graph3D
 
         Public Sub New(ByVal minX As Integer, ByVal minY As Integer, ByVal maxX As Integer, ByVal maxY As Integer, ByVal width As Integer, ByVal height As Integer, ByRef picturebox As PictureBox)
             Me.picturebox = picturebox
-            bm = bm
             ' The bitmap is fixed at 1000 by 1000, so drawing beyond that is cut off whatever the
             ' picture box size.
             bm = New Bitmap(1000, 1000)
@@ -289,7 +288,6 @@ Public Class graph3D
 
         Public Sub DrawString(ByVal text As String, ByVal pt1 As PointClass, ByVal offsetX As Double, ByVal offsetY As Double, ByVal size As Integer, ByVal color As Color, ByVal bkColor As Color)
             pt1 = Transform(pt1.x, pt1.y, pt1.z)
-            Dim fFamily As System.Drawing.FontFamily() = System.Drawing.FontFamily.GetFamilies(g)
             ' create a Font object.
             Dim font As New Font("Ariel", size, FontStyle.Regular, GraphicsUnit.World)
             ' measure the string to see how big the image is.
@@ -354,7 +352,7 @@ Public Class graph3D
     ''' <summary>
     ''' An index outside points is caught and 0 is returned instead of a point.
     ''' </summary>
-    Private Function [GetPoint](ByVal x As Double, ByVal y As Double)
+    Private Function GetPoint(ByVal x As Double, ByVal y As Double)
         Try
             Return points(y * X_Array.Length + x)
         Catch ex As Exception
@@ -477,40 +475,34 @@ Public Class graph3D
         axisPoints(6) = New PointClass(extents.maxX, extents.maxY, extents.maxZ)
         axisPoints(7) = New PointClass(extents.maxX, extents.minY, extents.maxZ)
         Dim i As Integer
-        Dim j_ = 8
-        Dim l = 0
+        Dim axisIndex = 8
+        Dim labelIndex = 0
         ' create the 2 smaller axis points and 1 label point for the y-axis.
         Dim interval As Double = 0.1 * extents.breadth
-        ' x_interval
         Dim x_interval As Double = 0.1 * extentValues.width
-        ' y_interval
         Dim y_interval As Double = 0.1 * extentValues.breadth
-        ' z_interval
         Dim z_interval As Double = 0.1 * extentValues.height
-        ' y_
-        Dim y_ As Double = extentValues.minY
-        ' x_
-        Dim x_ As Double = extentValues.minX
-        ' z_
-        Dim z_ As Double = extentValues.minZ
+        Dim yLabelValue As Double = extentValues.minY
+        Dim xLabelValue As Double = extentValues.minX
+        Dim zLabelValue As Double = extentValues.minZ
 
         ' Labels are stored as all y ticks first, then all x ticks, then the z ticks, then the
         ' three titles. DrawAxis relies on this order to pick which labels to mark red.
         Dim y As Double = extents.minY
         For i = 0 To Y_Array.Length - 1
             ' small axis for the y
-            y = points(i * (X_Array.Length - 0)).y
-            axisPoints(j_) = New PointClass(extents.minX, y, extents.minZ)
-            j_ += 1
-            axisPoints(j_) = New PointClass(extents.minX - extents.width / 30, y, (extents.minZ))
-            j_ += 1
+            y = points(i * X_Array.Length).y
+            axisPoints(axisIndex) = New PointClass(extents.minX, y, extents.minZ)
+            axisIndex += 1
+            axisPoints(axisIndex) = New PointClass(extents.minX - extents.width / 30, y, (extents.minZ))
+            axisIndex += 1
 
-            axisLabelPoints(l) = New PointClass(extents.minX - extents.width / 15, y, extents.minZ)
+            axisLabelPoints(labelIndex) = New PointClass(extents.minX - extents.width / 15, y, extents.minZ)
 
             ' create the label for the y-axis.
-            y_ = points(i * (X_Array.Length - 0)).originalY
-            axisLabels(l) = y_.ToString
-            l += 1
+            yLabelValue = points(i * X_Array.Length).originalY
+            axisLabels(labelIndex) = yLabelValue.ToString
+            labelIndex += 1
         Next
 
         ' create the smaller axis points and label points for the x-axis.
@@ -519,52 +511,51 @@ Public Class graph3D
         For i = 0 To X_Array.Length - 1
             ' small axis for the x
             x = points(i).x
-            axisPoints(j_) = New PointClass(x, extents.minY, extents.minZ)
-            j_ += 1
-            axisPoints(j_) = New PointClass(x, extents.minY - (extents.width / 30), extents.minZ)
-            j_ += 1
+            axisPoints(axisIndex) = New PointClass(x, extents.minY, extents.minZ)
+            axisIndex += 1
+            axisPoints(axisIndex) = New PointClass(x, extents.minY - (extents.width / 30), extents.minZ)
+            axisIndex += 1
 
             ' create the label for the x-axis.
-            x_ = points(i).originalX
-            axisLabelPoints(l) = New PointClass(x, extents.minY - extents.width / 15, extents.minZ)
-            axisLabels(l) = x_.ToString
-            l += 1
+            xLabelValue = points(i).originalX
+            axisLabelPoints(labelIndex) = New PointClass(x, extents.minY - extents.width / 15, extents.minZ)
+            axisLabels(labelIndex) = xLabelValue.ToString
+            labelIndex += 1
         Next
 
         ' create the smaller axis points and label points for the z-axis.
         interval = 0.1 * extents.height
         Dim z As Double = extents.minZ
-        ' The counter only sets the count of eleven z ticks and is not used in the body. The ticks
-        ' sit at 0%, 10% and so on up to 100% of the unraised height. Labels start at the smallest
-        ' map value; for values from 20 to 120 they read 20, 30 … 120.
-        For i = 30 To 40
+        ' Eleven z ticks sit at 0%, 10% and so on up to 100% of the unraised height. Labels
+        ' start at the smallest map value; for values from 20 to 120 they read 20, 30 … 120.
+        For i = 0 To 10
 
             ' add the small axis lines to the axisPoints array.
             ' add the label points to the labelPoints array.
             ' create the label for the z-axis.
 
-            axisPoints(j_) = New PointClass(extents.maxX, extents.minY, z)
-            j_ += 1
-            axisPoints(j_) = New PointClass(extents.maxX + extents.width / 30, extents.minY, z)
-            j_ += 1
-            axisLabelPoints(l) = New PointClass(extents.maxX + extents.width / 15, extents.minY, z)
-            axisLabels(l) = z_.ToString
-            l += 1
+            axisPoints(axisIndex) = New PointClass(extents.maxX, extents.minY, z)
+            axisIndex += 1
+            axisPoints(axisIndex) = New PointClass(extents.maxX + extents.width / 30, extents.minY, z)
+            axisIndex += 1
+            axisLabelPoints(labelIndex) = New PointClass(extents.maxX + extents.width / 15, extents.minY, z)
+            axisLabels(labelIndex) = zLabelValue.ToString
+            labelIndex += 1
 
-            z_ += z_interval
+            zLabelValue += z_interval
             z += interval
         Next
 
         ' add the labels for x,y and z axis.
-        axisLabelPoints(l) = New PointClass(extents.minX - extents.width / 7, extents.minY + extents.breadth / 2, extents.minZ)
-        axisLabels(l) = YLabel
-        l += 1
-        axisLabelPoints(l) = New PointClass(extents.minX + extents.width / 2, extents.minY - extents.width / 3, extents.minZ)
-        axisLabels(l) = XLabel
-        l += 1
-        axisLabelPoints(l) = New PointClass(extents.maxX + extents.width / 7, extents.minY, extents.minZ + extents.height / 2)
-        axisLabels(l) = ZLabel
-        l += 1
+        axisLabelPoints(labelIndex) = New PointClass(extents.minX - extents.width / 7, extents.minY + extents.breadth / 2, extents.minZ)
+        axisLabels(labelIndex) = YLabel
+        labelIndex += 1
+        axisLabelPoints(labelIndex) = New PointClass(extents.minX + extents.width / 2, extents.minY - extents.width / 3, extents.minZ)
+        axisLabels(labelIndex) = XLabel
+        labelIndex += 1
+        axisLabelPoints(labelIndex) = New PointClass(extents.maxX + extents.width / 7, extents.minY, extents.minZ + extents.height / 2)
+        axisLabels(labelIndex) = ZLabel
+        labelIndex += 1
     End Sub
     Public Sub New(ByRef picturebox As PictureBox, ByRef X_Array() As Integer, ByRef Y_Array() As Integer, ByRef Z_Array() As Integer, ByVal XLabel As String, ByVal YLabel As String, ByVal ZLabel As String)
         xLabelText = XLabel
@@ -624,17 +615,17 @@ Public Class graph3D
 
     Public Sub Set_viewport_angle(ByVal angleX As Double, ByVal angleY As Double, ByVal angleZ As Double)
         pointCount = 0
-        Dim i, id_y, id_x, id_z As Integer
+        Dim i, id_y, id_x, xValue, yValue As Integer
         ' The first call builds the points from the arrays. Later calls restore the original
         ' coordinates, so each view starts from unrotated data.
         If Not initialized Then
             For id_y = 0 To Y_Array.Length - 1
-                i = Y_Array(id_y)
+                yValue = Y_Array(id_y)
                 For id_x = 0 To X_Array.Length - 1
-                    id_z = X_Array(id_x)
+                    xValue = X_Array(id_x)
                     ' Stores X values as x and Y values as y, with X_Array.Length values per row.
                     ' Z_Array is read in the same row-major order.
-                    points(pointCount) = New PointClass(id_z, i, Z_Array(id_y * X_Array.Length + id_x))
+                    points(pointCount) = New PointClass(xValue, yValue, Z_Array(id_y * X_Array.Length + id_x))
                     pointCount += 1
                 Next
             Next
@@ -858,7 +849,7 @@ Public Class graph3D
     Private Sub DrawCursor(ByVal brush As Brush, ByVal x As Double, ByVal y As Double)
         Dim p As PointClass
         p = GetPoint(x, y)
-        viewport.DrawCursor(brush, CType(p, PointClass), 10, 10)
+        viewport.DrawCursor(brush, p, 10, 10)
     End Sub
 
     Public Sub Draw(ByVal wireFrame As Boolean)
