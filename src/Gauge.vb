@@ -22,7 +22,6 @@ Public Class Gauge
         Me.g = g
         Me.startRange = startRange
         Me.endRange = endRange
-        Me.numberCount = numberCount
         Me.startRedLineRange = startRedLineRange
         Me.endRedLineRange = endRedLineRange
         Me.backgroundColor = backgroundColor

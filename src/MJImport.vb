@@ -394,19 +394,19 @@ Public Class MJImport
 
             ' Collect items into lists.
             For index As Integer = 0 To NDMapArray.Length - 1
-                Dim rowIndex As WorkItem
-                rowIndex.row = index \ 16
-                rowIndex.col = index Mod 16
-                If (NDMapArray((rowIndex.row * 16) + rowIndex.col) <> MagicNumber) Then
+                Dim workItem As WorkItem
+                workItem.row = index \ 16
+                workItem.col = index Mod 16
+                If (NDMapArray((workItem.row * 16) + workItem.col) <> MagicNumber) Then
                     Continue For
                 End If
                 Select Case GetKnownNeighborsInDirection(index \ 16, index Mod 16)
                     Case 0
-                        ZeroNeighborsList.Add(rowIndex)
+                        ZeroNeighborsList.Add(workItem)
                     Case 1
-                        OneNeighborsList.Add(rowIndex)
+                        OneNeighborsList.Add(workItem)
                     Case 2
-                        TwoNeighborsList.Add(rowIndex)
+                        TwoNeighborsList.Add(workItem)
                     Case Else
                         Debug.Assert(False, "Incorrect number of known neighbors")
                 End Select
@@ -439,14 +439,14 @@ Public Class MJImport
         Console.Write(vbTab)
 
         For CTR = 0 To MAPDimension - 1
-            Console.Write(CType(Xaxis(CTR), String) & vbTab)
+            Console.Write(Xaxis(CTR) & vbTab)
         Next
 
         For CTR = 0 To MAPDimension - 1
             Console.WriteLine()
-            Console.Write(CType(YAxis(CTR), String) & vbTab)
+            Console.Write(YAxis(CTR) & vbTab)
             For CTR2 As Integer = 0 To MAPDimension - 1
-                Console.Write(CType(ZData(CTR2 + (MAPDimension * CTR)), String) & "  " & vbTab)
+                Console.Write(ZData(CTR2 + (MAPDimension * CTR)) & "  " & vbTab)
             Next
         Next
     End Sub
@@ -462,7 +462,6 @@ Public Class MJImport
         Dim FirstPos As Int16
         Dim SecondPos As Int16
         Dim Index As Integer
-        Dim NoOfCells As Int16
 
         ' Bin 15 keeps the last source bin.
         OutputList(15) = InputList(9) 'not interpolating that far

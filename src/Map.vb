@@ -25,7 +25,7 @@ Public Class Map
         Next
         For I As Integer = 0 To 256 - 1
             ' One byte per advance cell from offset 64, so MapData needs at least 320 bytes.
-            AdvArray(I) = CInt(MapData(64 + I))
+            AdvArray(I) = MapData(64 + I)
         Next
 
 
