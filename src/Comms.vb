@@ -558,6 +558,8 @@ Public Class Comms
 
                 Dim dequedTask As QueuedTask_T
                 SyncLock task_Q
+                    ' Disconnect, on another thread, may have emptied the queue since it was counted.
+                    If task_Q.Count = 0 Then Return
                     dequedTask = task_Q.Dequeue
                 End SyncLock
 
